@@ -1,0 +1,39 @@
+<Serializable()> _
+Public Class WhatsNewBugFixItem
+	Inherits WhatsNewItem
+
+	Private _parentWhatsNewItemId As Long
+
+	Public Property ParentWhatsNewItemId() As Long
+		Get
+			Return _parentWhatsNewItemId
+		End Get
+		Set(ByVal value As Long)
+			_parentWhatsNewItemId = value
+		End Set
+	End Property
+
+
+	''' <summary>
+	''' As with WhatsNewFeatureItem, both lists read as Nothing and assigning either throws.
+	''' Code walking a WhatsNewItem must check for Nothing.
+	''' </summary>
+	Public Overrides Property BugFixes() As WhatsNewItemCollection
+		Get
+			Return Nothing
+		End Get
+		Set(ByVal value As WhatsNewItemCollection)
+			Throw New InvalidOperationException("Can not set BugFixes property on WhatsNewBugFixItem")
+		End Set
+	End Property
+
+	Public Overrides Property Features() As WhatsNewItemCollection
+		Get
+			Return Nothing
+		End Get
+		Set(ByVal value As WhatsNewItemCollection)
+			Throw New InvalidOperationException("Can not set Features property on WhatsNewBugFixItem")
+		End Set
+	End Property
+
+End Class
