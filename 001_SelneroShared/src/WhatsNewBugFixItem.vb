@@ -15,14 +15,16 @@ Public Class WhatsNewBugFixItem
 
 
 	''' <summary>
-	''' As with WhatsNewFeatureItem, both lists read as Nothing and assigning either throws.
-	''' Code walking a WhatsNewItem must check for Nothing.
+	''' As with WhatsNewFeatureItem, both lists read as Nothing and assigning either throws, but for
+	''' the empty list that Mono's XmlSerializer assigns on reading. Code walking a WhatsNewItem must
+	''' check for Nothing.
 	''' </summary>
 	Public Overrides Property BugFixes() As WhatsNewItemCollection
 		Get
 			Return Nothing
 		End Get
 		Set(ByVal value As WhatsNewItemCollection)
+			If value IsNot Nothing AndAlso value.Count = 0 Then Exit Property
 			Throw New InvalidOperationException("Can not set BugFixes property on WhatsNewBugFixItem")
 		End Set
 	End Property
@@ -32,6 +34,7 @@ Public Class WhatsNewBugFixItem
 			Return Nothing
 		End Get
 		Set(ByVal value As WhatsNewItemCollection)
+			If value IsNot Nothing AndAlso value.Count = 0 Then Exit Property
 			Throw New InvalidOperationException("Can not set Features property on WhatsNewBugFixItem")
 		End Set
 	End Property

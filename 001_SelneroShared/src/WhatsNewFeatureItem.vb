@@ -14,13 +14,15 @@ Public Class WhatsNewFeatureItem
     End Property
 
     ''' <summary>
-    ''' Returning Nothing keeps XmlSerializer from writing this list. Any assignment throws.
+    ''' Returning Nothing keeps XmlSerializer from writing this list. Any assignment throws, but for
+    ''' the empty list that Mono's XmlSerializer assigns on reading.
     ''' </summary>
     Public Overrides Property BugFixes() As WhatsNewItemCollection
         Get
             Return Nothing
         End Get
         Set(ByVal value As WhatsNewItemCollection)
+            If value IsNot Nothing AndAlso value.Count = 0 Then Exit Property
             Throw New InvalidOperationException("Can not set BugFixes property on WhatsNewFeatureItem")
         End Set
     End Property
@@ -30,6 +32,7 @@ Public Class WhatsNewFeatureItem
             Return Nothing
         End Get
         Set(ByVal value As WhatsNewItemCollection)
+            If value IsNot Nothing AndAlso value.Count = 0 Then Exit Property
             Throw New InvalidOperationException("Can not set Features property on WhatsNewFeatureItem")
         End Set
     End Property
