@@ -2,19 +2,11 @@ Imports System.Net
 Imports ServiceStandIn
 
 Public Class UploadHelperTests
-    Private Shared Function FreePort() As Integer
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
-
     <Fact>
     Public Sub UploadStatementsThroughTheLoggingService()
         Dim saved As IWebProxy = WebRequest.DefaultWebProxy
-        Dim port As Integer = FreePort()
-        Dim offPort As Integer = FreePort()
+        Dim port As Integer = StandInServer.FreePort()
+        Dim offPort As Integer = StandInServer.FreePort()
         Using server As New StandInServer(port, True), offServer As New StandInServer(offPort, False)
             Try
                 Dim key As String = "course-" & Guid.NewGuid().ToString("N")

@@ -3,27 +3,19 @@ Imports System.Security.Cryptography
 Imports ServiceStandIn
 
 Public Class ServiceTests
-    Private Shared Function FreePort() As Integer
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
-
     <Fact>
     Public Sub ProxyCheckPassesThroughTheStandInAndFailsOnAClosedPort()
-        Dim port As Integer = FreePort()
+        Dim port As Integer = StandInServer.FreePort()
         Using New StandInServer(port, True)
             Assert.True(New Proxy().testProxySettings(New WebProxy("http://localhost:" & port)))
         End Using
-        Dim ex As Exception = Assert.Throws(Of Exception)(Function() New Proxy().testProxySettings(New WebProxy("http://localhost:" & FreePort())))
+        Dim ex As Exception = Assert.Throws(Of Exception)(Function() New Proxy().testProxySettings(New WebProxy("http://localhost:" & StandInServer.FreePort())))
         Assert.StartsWith("There was an error connecting to the server.", ex.Message)
     End Sub
 
     <Fact>
     Public Sub HelpersOperationsAnswerFromTheService()
-        Dim port As Integer = FreePort()
+        Dim port As Integer = StandInServer.FreePort()
         Using New StandInServer(port, True)
             Dim helper As New Helpers.Helpers() With {.Proxy = New WebProxy("http://localhost:" & port)}
 

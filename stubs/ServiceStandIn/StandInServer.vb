@@ -127,6 +127,17 @@ Public Class StandInServer
         Return ms.ToArray()
     End Function
 
+    ''' <summary>
+    ''' A port that nothing on this machine listens on now, for a stand-in of a test's own.
+    ''' </summary>
+    Public Shared Function FreePort() As Integer
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Return port
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         listener.Close()
     End Sub
