@@ -90,7 +90,7 @@ Public Class StandInServer
         If operation.EndsWith("SOAPMessageSize") Then
             Dim name As String = If(arg("fileName"), arg("SKU"))
             Dim files() As String = If(name Is Nothing, Directory.GetFiles(Path.Combine(dataFolder, "files")), {Path.Combine(dataFolder, "files", name)})
-            Return files.Where(AddressOf File.Exists).Sum(Function(f) If(operation.Contains("Compressed"), GZip(File.ReadAllBytes(f)).LongLength, New FileInfo(f).Length))
+            Return files.Where(AddressOf File.Exists).Sum(Function(f) If(operation.Contains("Compressed"), If(Compression.CompressToGZipBytes(File.ReadAllBytes(f)), New Byte() {}).LongLength, New FileInfo(f).Length))
         End If
         Throw New NotSupportedException("Unknown operation " & operation)
     End Function
@@ -117,14 +117,6 @@ Public Class StandInServer
         If list.Name.LocalName <> "ArrayOfString" Then Return False
         File.AppendAllLines(Path.Combine(StatementsFolder, destinationKey & ".txt"), list.Elements().Select(Function(e) e.Value))
         Return True
-    End Function
-
-    Private Shared Function GZip(ByVal bytes() As Byte) As Byte()
-        Dim ms As New MemoryStream()
-        Using zip As New GZipStream(ms, CompressionMode.Compress)
-            zip.Write(bytes, 0, bytes.Length)
-        End Using
-        Return ms.ToArray()
     End Function
 
     ''' <summary>
