@@ -207,6 +207,7 @@ Public Class Encryption
                 decryptedStream.Seek(0L, System.IO.SeekOrigin.Begin)
                 Return decryptedStream
             Catch e As System.Security.Cryptography.CryptographicException
+                streamToDecrypt.Close()
                 Throw New Exception("The test file you tried to load was not created for your machine!", e)
             End Try
 

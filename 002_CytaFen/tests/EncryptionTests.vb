@@ -29,6 +29,7 @@ Public Class EncryptionTests
         Dim encrypted As String = TempFile(crypt.encryptFile(TempFile(original), "SKU-1"))
         Dim wrong() As Byte = crypt.getDecryptedBytes(encrypted, "SKU-2")
         Assert.False(wrong IsNot Nothing AndAlso wrong.SequenceEqual(original))
+        Assert.Equal(original, crypt.getDecryptedBytes(encrypted, "SKU-1"))
     End Sub
 
     <Fact>
