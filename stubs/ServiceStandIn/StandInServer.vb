@@ -3,7 +3,6 @@
 ' picks the operation from the SOAPAction header and computes each answer from its arguments and
 ' the data folder beside it. Only the operations that the clients in this repository call.
 Imports System.IO
-Imports System.IO.Compression
 Imports System.Net
 Imports System.Security.Cryptography
 Imports System.Xml.Linq
@@ -108,9 +107,7 @@ Public Class StandInServer
         If String.IsNullOrEmpty(userName) Then Return False
         Dim list As XElement
         Try
-            Using unzip As New GZipStream(New MemoryStream(Convert.FromBase64String(statements)), CompressionMode.Decompress)
-                list = XDocument.Load(unzip).Root
-            End Using
+            list = XDocument.Load(New MemoryStream(Compression.DecompressFromGZipBytes(Convert.FromBase64String(statements)))).Root
         Catch ex As Exception
             Return False
         End Try
