@@ -19,6 +19,7 @@ Public Class Drawing
                                  Convert.ToInt32(Math.Ceiling(imageToScale.Height * scaleFactor)))
         Dim g As Graphics = Graphics.FromImage(newBmp)
         g.DrawImage(imageToScale, 0, 0, newBmp.Width, newBmp.Height)
+        g.Dispose()
         Return newBmp
     End Function
 
@@ -42,6 +43,10 @@ Public Class Drawing
         g.SmoothingMode = SmoothingMode.AntiAlias
         Dim b As New SolidBrush(Color.Black)
         g.FillPath(b, graphicsPath)
+        b.Dispose()
+        g.Dispose()
+        stringF.Dispose()
+        graphicsPath.Dispose()
 
         Return newBmp
     End Function

@@ -21,14 +21,14 @@ Public Class Encryption
     ' A more simlpe way do de/encrypt text with random Key ( Keycode )
     Public Shared Function SimpleCrypt(ByVal strText As String) As String
         Dim s1 As String = String.Empty
-        ' Mid and Asc are 1-based. Characters below 128 move up by 128 and those above 128
-        ' move down, so applying the function twice restores the text, for example 65 to 193
-        ' and back to 65.
+        ' Mid and Asc are 1-based. Characters below 128 move up by 128 and the others move
+        ' down, so applying the function twice restores the text, for example 65 to 193 and
+        ' back to 65.
         For i = 1 To strText.Length
             If Asc(Mid(strText, i, 1)) < 128 Then
                 ' encrypt
                 s1 = Asc(Mid(strText, i, 1)) + 128
-            ElseIf Asc(Mid(strText, i, 1)) > 128 Then
+            ElseIf Asc(Mid(strText, i, 1)) >= 128 Then
                 ' decrypt
                 s1 = Asc(Mid(strText, i, 1)) - 128
             End If

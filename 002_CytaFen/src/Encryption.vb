@@ -212,7 +212,7 @@ Public Class Encryption
             End Try
 
 
-        Catch x As Exception
+        Catch x As Exception When Not TypeOf x.InnerException Is System.Security.Cryptography.CryptographicException
             log.Info(x.Message)
         End Try
     End Function
@@ -350,6 +350,7 @@ Public Class Encryption
             Catch ex As Exception
                 log.Info(ex.Message)
                 ms.Seek(0L, SeekOrigin.Begin)
+                outputStream.SetLength(0L)
                 outputStream.Write(ms.ToArray, 0, ms.ToArray.Length)
                 outputStream.Seek(0L, SeekOrigin.Begin)
             End Try
@@ -420,7 +421,7 @@ Public Class Encryption
             For itemp = 1 To Len(strText)
                 If Asc(Mid(strText, itemp, 1)) < 128 Then
                     strTemp = CStr(Asc(Mid(strText, itemp, 1)) + 128)
-                ElseIf Asc(Mid(strText, itemp, 1)) > 128 Then
+                ElseIf Asc(Mid(strText, itemp, 1)) >= 128 Then
                     strTemp = CStr(Asc(Mid(strText, itemp, 1)) - 128)
                 End If
 

@@ -30,6 +30,10 @@ Public Class EncryptionTests
         Dim wrong() As Byte = crypt.getDecryptedBytes(encrypted, "SKU-2")
         Assert.False(wrong IsNot Nothing AndAlso wrong.SequenceEqual(original))
         Assert.Equal(original, crypt.getDecryptedBytes(encrypted, "SKU-1"))
+
+        Dim underKey As String = TempFile(crypt.encryptFile(Enumerable.Repeat(CByte(9), 32).ToArray(), original))
+        Dim failure As Exception = Assert.Throws(Of Exception)(Function() crypt.decryptfiles(New FileStream(underKey, FileMode.Open), Enumerable.Repeat(CByte(7), 32).ToArray()))
+        Assert.Equal("The test file you tried to load was not created for your machine!", failure.Message)
     End Sub
 
     <Fact>

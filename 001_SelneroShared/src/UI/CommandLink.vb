@@ -20,6 +20,7 @@ Public Class CommandLink
     Public Declare Auto Function SendMessage Lib "User32.dll" Alias "SendMessage" (ByVal hWnd As HandleRef, ByVal Msg As Integer, ByVal wParam As System.IntPtr, ByVal lParam As System.IntPtr) As System.IntPtr
     Public Declare Auto Function SendMessage Lib "User32.dll" Alias "SendMessage" (ByVal hWnd As HandleRef, ByVal Msg As Integer, ByVal wParam As System.IntPtr, ByVal lParam As Integer) As System.IntPtr
     Friend Const BM_SETIMAGE As Int32 = 247
+    Private Declare Function DestroyIcon Lib "User32.dll" (ByVal hIcon As System.IntPtr) As Boolean
 
     Public Sub New()
         ' With System style the native button does the drawing, which the command-link style, note
@@ -52,7 +53,7 @@ Public Class CommandLink
     Private _note As String = String.Empty
     <Editor("System.ComponentModel.Design.MultilineStringEditor, System.Design", "System.Drawing.Design.UITypeEditor"), _
     Description("The optional supplemental explanation for the CommandLink control."), _
-    Category("Appearance"), DefaultValue("Please enter a supplemental message here.")> _
+    Category("Appearance"), DefaultValue("")> _
     Public Property SupplementalExplanation() As String
         Get
             Return _note
@@ -104,7 +105,8 @@ Public Class CommandLink
             If value Is Nothing OrElse TempClass.IsPreVistaOS Then Exit Property
             Dim c As New HandleRef(Me, Me.Handle)
             ' wParam 1 marks lParam as an icon handle, created here from the bitmap by GetHicon.
-            SendMessage(c, BM_SETIMAGE, New IntPtr(1), _bmp.GetHicon.ToInt32)
+            ' The message returns the icon it replaces, which is destroyed.
+            DestroyIcon(SendMessage(c, BM_SETIMAGE, New IntPtr(1), _bmp.GetHicon.ToInt32))
         End Set
     End Property
 
