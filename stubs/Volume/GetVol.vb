@@ -1,4 +1,4 @@
-' STAND-IN: the drive serial reader that 002_CytaFen's Encryption needs. These machines have no
+' STAND-IN: the drive serial reader that CytaFen's Encryption needs. These machines have no
 ' Windows drives, so the serial is made from this machine's id and the drive letter: stable on one
 ' machine, different on another.
 Imports System.IO
