@@ -78,8 +78,8 @@ Public Class Encryption
                             bytes = sha1.ComputeHash(strm)
                         End Using
                     Case CryptoOptions.SHA256
-                        Using sha1 As New SHA256Managed
-                            bytes = sha1.ComputeHash(strm)
+                        Using sha256 As New SHA256Managed
+                            bytes = sha256.ComputeHash(strm)
                         End Using
                     Case Else
                         Throw New Exception("Crypto implementation not defined. Please email our support.")
@@ -101,8 +101,8 @@ Public Class Encryption
                         bytes = sha1.ComputeHash(byteArray)
                     End Using
                 Case CryptoOptions.SHA256
-                    Using sha1 As New SHA256Managed
-                        bytes = sha1.ComputeHash(byteArray)
+                    Using sha256 As New SHA256Managed
+                        bytes = sha256.ComputeHash(byteArray)
                     End Using
                 Case Else
                     Throw New Exception("Crypto implementation not defined. Please email our support.")
