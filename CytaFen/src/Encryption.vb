@@ -70,8 +70,7 @@ Public Class Encryption
             Dim rijndaelAlg As Rijndael = Rijndael.Create
             Dim m As New MemoryStream()
             Dim cs As New CryptoStream(m, rijndaelAlg.CreateEncryptor(keyToEncryptWith, byteIV), CryptoStreamMode.Write)
-            Dim writeValue() As Byte = bytesToEncrypt
-            cs.Write(writeValue, 0, writeValue.Length)
+            cs.Write(bytesToEncrypt, 0, bytesToEncrypt.Length)
             cs.FlushFinalBlock()
             Dim retVal As Byte() = m.ToArray
             cs.Close()
@@ -381,8 +380,7 @@ Public Class Encryption
             Loop
             f.Close()
             Dim uncompressedBytes() As Byte = m.ToArray
-            Dim compressedBytes() As Byte = compressBytes(uncompressedBytes)
-            Return compressedBytes
+            Return compressBytes(uncompressedBytes)
         Catch x As Exception
             log.Info(x.Message)
 

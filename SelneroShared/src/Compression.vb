@@ -21,7 +21,7 @@ Public Class Compression
         If bytes Is Nothing OrElse bytes.Length < 3 Then Return False
         If bytes(0) <> &H1F Then Return False
         If bytes(1) <> &H8B Then Return False
-        If Convert.ToInt32(bytes(2)) <> 8 Then Return False
+        If bytes(2) <> 8 Then Return False
         Return True
     End Function
 
@@ -39,8 +39,7 @@ Public Class Compression
                 gz.Write(bytesToCompress, 0, bytesToCompress.Length)
             End Using
             strm.Seek(0, SeekOrigin.Begin)
-            Dim bytes() As Byte = strm.ToArray
-            Return bytes
+            Return strm.ToArray
         End Using
     End Function
 
@@ -61,8 +60,7 @@ Public Class Compression
                 End Using
             End Using
             strm.Seek(0, SeekOrigin.Begin)
-            Dim bytes() As Byte = strm.ToArray
-            Return bytes
+            Return strm.ToArray
         End Using
     End Function
 

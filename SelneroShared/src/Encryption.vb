@@ -34,7 +34,7 @@ Public Class Encryption
             End If
             ' The Mid statement replaces the character in the local copy, so the caller's
             ' string is unchanged.
-            Mid(strText, (i), 1) = Chr(CInt(s1))
+            Mid(strText, i, 1) = Chr(CInt(s1))
         Next i
         Return strText
     End Function
@@ -53,8 +53,7 @@ Public Class Encryption
         ' characters.
         Dim data As Byte() = Convert.FromBase64String(input)
         Dim hashBytes As Byte() = algo.ComputeHash(data)
-        Dim hashData As String = System.Convert.ToBase64String(hashBytes)
-        Return hashData
+        Return System.Convert.ToBase64String(hashBytes)
     End Function
 
     Public Shared Function ComputeHashSHA1(ByVal filePath As String) As String

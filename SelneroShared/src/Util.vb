@@ -293,12 +293,10 @@ Public NotInheritable Class Util
         End If
 
         Dim memStream As MemoryStream = XmlSerializeToMem(objectToConvert)
-        Dim returnedValue As Byte()
         Try
             ' ToArray copies the whole buffer regardless of Position. ConvertFromByteArray
             ' with the same T reads it back.
-            returnedValue = memStream.ToArray
-            Return returnedValue
+            Return memStream.ToArray
         Finally
             If memStream IsNot Nothing Then
                 memStream.Dispose()
